@@ -342,11 +342,10 @@ Public Class Form1
         stringValue += CRLF
         TextBox1.Text += stringValue
 
-        ' CtlState is read only while enabled. Otherwise State keeps its default 0, and the later
-        ' State lines are chosen from that.
+        ' The State line below is chosen from this read. DrawerOpened is asked only while enabled.
+        State = m_CashDrawer.CtlState
         If Enabled Then
 
-            State = m_CashDrawer.CtlState
             Select Case State
                 Case OPOS_S_CLOSED
                     ' nothing necessary
