@@ -147,7 +147,7 @@ Public Class Form1
 
         Else
 
-            ' Guards the programmatic unchecks in Close and Open, which happen with Enabled
+            ' Guards the programmatic unchecks in Open, Release and Close, which happen with Enabled
             ' already False.
             If Enabled Then
 
@@ -262,8 +262,9 @@ Public Class Form1
         TextBox1.Text += stringValue
 
         iValue = m_CashDrawer.CapPowerReporting
-        ' Any nonzero value is printed as OPOS_PR_STANDARD.
-        If iValue Then
+        If iValue = OPOS_PR_ADVANCED Then
+            stringValue = "CapPowerReporting = OPOS_PR_ADVANCED"
+        ElseIf iValue Then
             stringValue = "CapPowerReporting = OPOS_PR_STANDARD"
         Else
             stringValue = "CapPowerReporting = OPOS_PR_NONE"
@@ -575,7 +576,10 @@ Public Class Form1
 
         If ResultCode = OPOS_SUCCESS Then
 
+            ' ReleaseDevice also disables the device. Enabled goes False before the uncheck, as in Close.
             Claimed = False
+            Enabled = False
+            CheckBox1.Checked = False
             Call UpdateState(3)
 
         Else

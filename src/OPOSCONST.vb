@@ -7,6 +7,8 @@ Module OPOSCONST
 
     Public Const OPOS_CH_INTERNAL As Integer = 1
 
+    Public Const OPOS_PR_ADVANCED As Integer = 2
+
     Public Const OPOS_S_CLOSED As Integer = 1
     Public Const OPOS_S_IDLE As Integer = 2
     Public Const OPOS_S_BUSY As Integer = 3

@@ -158,6 +158,11 @@ Public Class Form1Tests
         Assert.False(Drawer.Claimed)
         Assert.True(Control("Button2").Enabled)
         Assert.False(Control("Button9").Enabled)
+
+        ' Released while enabled: the device is disabled too, and so are the drawer buttons.
+        Press("Button2", "CheckBox1", "Button9")
+        Assert.False(CType(Control("CheckBox1"), CheckBox).Checked)
+        Assert.Equal({"Button10", "Button11", "Button2", "Button6", "CheckBox1"}, Usable())
     End Sub
 
     <Fact>
@@ -216,9 +221,10 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub Job17_AFailedCallShowsItsReturnValueAndResultCodes()
-        ' Release gives the device up, so the drawer buttons that stay usable now fail.
+        ' The device is disabled behind the form's back, so the drawer buttons that stay usable now fail.
         EnableDevice("usbdrawer1")
-        Press("Button9", "Button3")
+        Drawer.DeviceEnabled = False
+        Press("Button3")
         Assert.Equal({"OPOS Error: OpenDrawer Method" & Environment.NewLine & "Return Value = 105, ResultCode = 105, ResultCodeExtended = 0"}, Boxes)
     End Sub
 
