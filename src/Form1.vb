@@ -774,8 +774,8 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Data values 0 and 1 are drawer status, and 2001 and 2004 go to ProcessDeviceState. Any other
-    ''' value is not logged.
+    ''' Data values 0 and 1 are drawer status, and OPOS_PS_ONLINE and OPOS_PS_OFF_OFFLINE go to
+    ''' ProcessDeviceState. Any other value is not logged.
     ''' </summary>
     Private Sub m_CashDrawer_StatusUpdateEvent(sender As Object, e As AxOposCashDrawer_CCO._IOPOSCashDrawerEvents_StatusUpdateEventEvent) Handles m_CashDrawer.StatusUpdateEvent
 
@@ -785,10 +785,10 @@ Public Class Form1
                 ProcessDrawerStatus(0)
             Case 1
                 ProcessDrawerStatus(1)
-            Case 2001
-                ProcessDeviceState(2001)
-            Case 2004
-                ProcessDeviceState(2004)
+            Case OPOS_PS_ONLINE
+                ProcessDeviceState(OPOS_PS_ONLINE)
+            Case OPOS_PS_OFF_OFFLINE
+                ProcessDeviceState(OPOS_PS_OFF_OFFLINE)
 
         End Select
 
