@@ -200,12 +200,11 @@ Public Class Form1
     'WaitForDrawerClose
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
 
-        ' In decimal these are 2500, 500, 100 and 1000. The call does not return until the drawer
-        ' is closed or it fails.
-        Dim BeepTimeout As Integer = &H9C4
-        Dim BeepFrequency As Integer = &H1F4
-        Dim BeepDuration As Integer = &H64
-        Dim DrawerClosedTimeout As Integer = &H3E8
+        ' The call does not return until the drawer is closed or it fails.
+        Dim BeepTimeout As Integer = 2500
+        Dim BeepFrequency As Integer = 500
+        Dim BeepDuration As Integer = 100
+        Dim DrawerClosedTimeout As Integer = 1000
 
         ReturnValue = m_CashDrawer.WaitForDrawerClose(BeepTimeout, BeepFrequency, BeepDuration, DrawerClosedTimeout)
         ResultCode = m_CashDrawer.ResultCode
@@ -222,7 +221,7 @@ Public Class Form1
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
 
         ' Sends command 1 with pData 0 and an empty string.
-        Dim EventNumber As Integer = &H1
+        Dim EventNumber As Integer = 1
         Dim pData As Integer
         Dim pString As String = ""
 
