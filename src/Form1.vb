@@ -67,9 +67,6 @@ Public Class Form1
 
     Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
 
-        Dim i As Integer
-
-        i = ComboBox1.SelectedIndex
         LogicalDeviceName = ComboBox1.Text
 
     End Sub
@@ -634,7 +631,6 @@ Public Class Form1
     Private Function VerifyDrawerClosed() As Boolean
 
         Dim DrawerIsOpened As Boolean
-        Dim DrawerFound As Boolean = True
 
         If m_CashDrawer.DeviceDescription().CompareTo("RENLAVIO Model 554A") = 0 Then
 
@@ -644,7 +640,7 @@ Public Class Form1
             Else
                 If Not DrawerIsOpened Then
                     Return True
-                ElseIf DrawerIsOpened = DrawerFound Then
+                ElseIf DrawerIsOpened Then
                     Return False
                 End If
             End If
