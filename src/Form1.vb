@@ -841,7 +841,7 @@ Public Class Form1
 
         While i < Count
 
-            registrykey = Registry.LocalMachine.OpenSubKey("SOFTWARE\\OLEforRetail\\ServiceOPOS\\CashDrawer\\" & keys(i))
+            registrykey = Registry.LocalMachine.OpenSubKey("SOFTWARE\OLEforRetail\ServiceOPOS\CashDrawer\" & keys(i))
             Name = registrykey.GetValue(ValueName)
 
             ' The list shows the subkey name, which Open later takes as the logical device name.
@@ -871,7 +871,7 @@ Public Class Form1
         Dim KeyName() As String
         Dim Count As Integer = 0
 
-        registrykey = Registry.LocalMachine.OpenSubKey("SOFTWARE\\OLEforRetail\\ServiceOPOS\\CashDrawer")
+        registrykey = Registry.LocalMachine.OpenSubKey("SOFTWARE\OLEforRetail\ServiceOPOS\CashDrawer")
 
         If registrykey Is Nothing Then
 
