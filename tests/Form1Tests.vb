@@ -11,7 +11,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job01_StartListsOnlyTheDrawersWithTheFourDeviceNames()
+    Public Sub StartListsOnlyTheDrawersWithTheFourDeviceNames()
         Dim list As ComboBox = CType(Control("ComboBox1"), ComboBox)
         Assert.Equal({"usbdrawer1", "usbdrawer2"}, list.Items.Cast(Of String)().OrderBy(Function(n) n))
         Assert.Equal(0, list.SelectedIndex)
@@ -19,14 +19,14 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job02_OpenOpensTheChosenLogicalName()
+    Public Sub OpenOpensTheChosenLogicalName()
         OpenDevice("usbdrawer2")
         Assert.Equal("APGUSBMDCD-2", Drawer.DeviceName)
         Assert.Equal({"Button10", "Button11", "Button2", "Button6", "CheckBox1"}, Usable())
     End Sub
 
     <Fact>
-    Public Sub Job03_ClaimSwapsClaimForRelease()
+    Public Sub ClaimSwapsClaimForRelease()
         OpenDevice("usbdrawer1")
         Press("Button2")
         Assert.False(Control("Button2").Enabled)
@@ -34,7 +34,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job04_EnableDeviceMakesTheDrawerButtonsUsable()
+    Public Sub EnableDeviceMakesTheDrawerButtonsUsable()
         EnableDevice("usbdrawer1")
         Assert.Equal({"Button10", "Button11", "Button3", "Button4", "Button5", "Button6", "Button7", "Button8", "Button9", "CheckBox1", "CheckBox2"}, Usable())
         Assert.Contains("Cash Drawer is Online", Log)
@@ -44,7 +44,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job04_EnableDeviceRefusals()
+    Public Sub EnableDeviceRefusals()
         ' Before Claim the device refuses, and the tick is undone.
         OpenDevice("usbdrawer1")
         Press("CheckBox1")
@@ -60,7 +60,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job04_OtherModelsDisableWithTheDrawerOpen()
+    Public Sub OtherModelsDisableWithTheDrawerOpen()
         EnableDevice("usbdrawer2")
         Press("Button3", "CheckBox1")
         Assert.Empty(Boxes)
@@ -68,7 +68,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job05_OpenDrawerLogsTheDrawerStatus()
+    Public Sub OpenDrawerLogsTheDrawerStatus()
         EnableDevice("usbdrawer1")
         Press("Button3")
         Assert.StartsWith("Status Update Event: Drawer Status - Time stamp [ ", LogLines(0))
@@ -76,7 +76,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job06_WaitForDrawerCloseReturnsOnceTheDrawerIsShut()
+    Public Sub WaitForDrawerCloseReturnsOnceTheDrawerIsShut()
         EnableDevice("usbdrawer1")
         Press("Button3", "Button4")
         Assert.Equal("Cash Drawer is Closed", LogLines(1))
@@ -84,7 +84,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job07_DirectIOLogsTheDeviceAnswer()
+    Public Sub DirectIOLogsTheDeviceAnswer()
         EnableDevice("usbdrawer1")
         Press("Button5")
         Assert.StartsWith("Direct IO Event - Time stamp [ ", LogLines(0))
@@ -92,7 +92,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job08_PropertiesDumpsOneLineEachAboveTheLog()
+    Public Sub PropertiesDumpsOneLineEachAboveTheLog()
         EnableDevice("usbdrawer1")
         Dim before As String = Log
         Press("Button6")
@@ -112,7 +112,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job08_PropertiesBeforeEnablingReportTheState()
+    Public Sub PropertiesBeforeEnablingReportTheState()
         OpenDevice("usbdrawer1")
         Press("Button6")
         Assert.Single(LogLines, "State = OPOS_S_IDLE")
@@ -121,7 +121,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job09_RetrieveStatisticsShowsTheReportedDocument()
+    Public Sub RetrieveStatisticsShowsTheReportedDocument()
         EnableDevice("usbdrawer1")
         Press("Button3", "Button7")
         Dim view As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Name = "OPOSXMLView")
@@ -133,7 +133,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job10_CheckHealthLogsTheHealthText()
+    Public Sub CheckHealthLogsTheHealthText()
         EnableDevice("usbdrawer1")
         Press("Button8")
         Assert.NotEqual("", Drawer.CheckHealthText)
@@ -141,7 +141,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job11_FreezeEventsHoldsEventsUntilUnticked()
+    Public Sub FreezeEventsHoldsEventsUntilUnticked()
         EnableDevice("usbdrawer1")
         Dim before As String = Log
         Press("CheckBox2", "Button3", "Button5")
@@ -152,7 +152,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job12_ReleaseGivesTheClaimUp()
+    Public Sub ReleaseGivesTheClaimUp()
         OpenDevice("usbdrawer1")
         Press("Button2", "Button9")
         Assert.False(Drawer.Claimed)
@@ -166,7 +166,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job13_CloseGoesBackToTheList()
+    Public Sub CloseGoesBackToTheList()
         EnableDevice("usbdrawer1")
         Press("Button10")
         Assert.Equal({"Please Disable the Cash Drawer device before Closing"}, Boxes)
@@ -178,7 +178,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job13_Job16_OtherModelsCloseAndQuitWhileEnabled()
+    Public Sub OtherModelsCloseAndQuitWhileEnabled()
         EnableDevice("usbdrawer2")
         Press("Button10")
         Assert.Equal(OPOS_S_CLOSED, Drawer.CtlState)
@@ -190,7 +190,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job14_ClearEmptiesTheLogAndDropsTheScrollBar()
+    Public Sub ClearEmptiesTheLogAndDropsTheScrollBar()
         EnableDevice("usbdrawer1")
         Press("Button5", "Button5", "Button5", "Button5", "Button5", "Button5")
         Dim box As TextBox = CType(Control("TextBox1"), TextBox)
@@ -201,14 +201,14 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job15_ComingOnlineLogsTheDrawerState()
+    Public Sub ComingOnlineLogsTheDrawerState()
         EnableDevice("usbdrawer1")
         Assert.StartsWith("Status Update Event: Drawer State - Time stamp [ ", LogLines(0))
         Assert.Equal("Cash Drawer is Online", LogLines(1))
     End Sub
 
     <Fact>
-    Public Sub Job16_QuitClosesTheDevice()
+    Public Sub QuitClosesTheDevice()
         EnableDevice("usbdrawer1")
         Answering(Sub() Form.Close())
         Assert.Equal({"Please Disable the Cash Drawer device before Terminating the Application"}, Boxes)
@@ -220,7 +220,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Job17_AFailedCallShowsItsReturnValueAndResultCodes()
+    Public Sub AFailedCallShowsItsReturnValueAndResultCodes()
         ' The device is disabled behind the form's back, so the drawer buttons that stay usable now fail.
         EnableDevice("usbdrawer1")
         Drawer.DeviceEnabled = False
